@@ -9,38 +9,11 @@ Imports System.Web.UI.HtmlControls
 Namespace ASP
 Public Class emr_iptreatmentsummary_aspx
     Inherits Global.EMR_IPTreatmentSummary
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
     Private Shared __stringResource As Object
     Private Shared __fileDependencies As Object
-
-    Protected WithEvents ScriptManager1 As Global.System.Web.UI.ScriptManager
-    Protected WithEvents spnDate As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents spnDoctor As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents spnAdmitDate As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents SpnHospitalHead As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents SpnHospital As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents hdnparentDocCode As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hdnPrintRights As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents divViewVisitDates As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents AdmissionDate As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents AdmittedDoctor As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents IPAdmissionDateSelDiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents IPDateSelDiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents hidTreatmentFDate As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hidTreatmentTDate As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hidEntdate As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hidOpnKey As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hidLoadSignficdata As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hdnShowSignificantData As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hdnSignificantDataTitle As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents divTreatmentPacs As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents DivReferrence As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents divmaintitle As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents hdnDocSelEnable As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents SummaryDiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents divPnotes As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents divProgressData As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     <System.Diagnostics.DebuggerNonUserCode()>
     Public Sub New()
