@@ -4,7 +4,7 @@
 set -e
 cd "$(dirname "$0")"
 install() {
-    if ! command -v fastcgi-mono-server4 nginx pg_ctlcluster >/dev/null || [ ! -d /usr/lib/mono/gac/System.Web.Extensions ]; then
+    if ! (command -v fastcgi-mono-server4 && command -v nginx && command -v pg_ctlcluster) >/dev/null || [ ! -d /usr/lib/mono/gac/System.Web.Extensions ]; then
         apt-get update -qq
         DEBIAN_FRONTEND=noninteractive apt-get install -y -qq postgresql nginx-light mono-fastcgi-server4 \
             libmono-system-web-extensions4.0-cil libmono-system-data-datasetextensions4.0-cil >/dev/null
