@@ -1,9 +1,9 @@
+' Stand-in for the hospital record's sign-in, which is not part of this page. Asked without a UserCode it shows a
+' form for the session keys that the page reads; given them, it stores them in the session and returns to ReturnUrl.
 Imports System.Collections.Specialized
 Imports System.Web
 Imports System.Web.SessionState
 
-' Stand-in for the hospital record's sign-in, which is not part of this page. Asked without a UserCode it shows a
-' form for the session keys that the page reads; given them, it stores them in the session and returns to ReturnUrl.
 Public Class SignIn
     Implements IHttpHandler, IRequiresSessionState
 
