@@ -562,7 +562,7 @@ Public Class EMR_IPTreatmentSummary
 
             If paramData("Temp") = "True" Then
                 datasetTemp = datasetTemp & "</dataset>"
-                If Not (dsRange Is Nothing) AndAlso Not IsDBNull(dsRange.Rows(0).Item("TEMP_NORM_MIN")) And Not IsDBNull(dsRange.Rows(0).Item("TEMP_NORM_MAX")) Then
+                If Not (dsRange Is Nothing) AndAlso dsRange.Rows.Count > 0 AndAlso Not IsDBNull(dsRange.Rows(0).Item("TEMP_NORM_MIN")) AndAlso Not IsDBNull(dsRange.Rows(0).Item("TEMP_NORM_MAX")) Then
                     datasetTemp = datasetTemp & "<trendlines>"
                     datasetTemp = datasetTemp & "<line startValue='" & dsRange.Rows(0).Item("TEMP_NORM_MIN") & "' endValue='" & dsRange.Rows(0).Item("TEMP_NORM_MAX") & "' color='33CC99' displayValue='NormalRange'  isTrendZone='1'/>" & vbCrLf
                     datasetTemp = datasetTemp & "</trendlines>"
@@ -571,7 +571,7 @@ Public Class EMR_IPTreatmentSummary
 
             If paramData("Pulse") = "True" Then
                 datasetPulse = datasetPulse & "</dataset>"
-                If Not (dsRange Is Nothing) AndAlso Not IsDBNull(dsRange.Rows(0).Item("PULSE_NORM_MIN")) And Not IsDBNull(dsRange.Rows(0).Item("PULSE_NORM_MAX")) Then
+                If Not (dsRange Is Nothing) AndAlso dsRange.Rows.Count > 0 AndAlso Not IsDBNull(dsRange.Rows(0).Item("PULSE_NORM_MIN")) AndAlso Not IsDBNull(dsRange.Rows(0).Item("PULSE_NORM_MAX")) Then
                     datasetTemp = datasetTemp & "<trendlines>"
                     datasetTemp = datasetTemp & "<line startValue='" & dsRange.Rows(0).Item("PULSE_NORM_MIN") & "' endValue='" & dsRange.Rows(0).Item("PULSE_NORM_MAX") & "' color='33CC99' displayValue='NormalRange'  isTrendZone='1'/>" & vbCrLf
                     datasetTemp = datasetTemp & "</trendlines>"
@@ -580,7 +580,7 @@ Public Class EMR_IPTreatmentSummary
 
             If paramData("Resp") = "True" Then
                 datasetResp = datasetResp & "</dataset>"
-                If Not (dsRange Is Nothing) AndAlso Not IsDBNull(dsRange.Rows(0).Item("RESP_NORM_MIN")) And Not IsDBNull(dsRange.Rows(0).Item("RESP_NORM_MAX")) Then
+                If Not (dsRange Is Nothing) AndAlso dsRange.Rows.Count > 0 AndAlso Not IsDBNull(dsRange.Rows(0).Item("RESP_NORM_MIN")) AndAlso Not IsDBNull(dsRange.Rows(0).Item("RESP_NORM_MAX")) Then
                     datasetTemp = datasetTemp & "<trendlines>"
                     datasetTemp = datasetTemp & "<line startValue='" & dsRange.Rows(0).Item("RESP_NORM_MIN") & "' endValue='" & dsRange.Rows(0).Item("RESP_NORM_MAX") & "' color='33CC99' displayValue='NormalRange'  isTrendZone='1'/>" & vbCrLf
                     datasetTemp = datasetTemp & "</trendlines>"
@@ -588,7 +588,7 @@ Public Class EMR_IPTreatmentSummary
             End If
             If paramData("SBP") = "True" Then
                 datasetSBP = datasetSBP & "</dataset>"
-                If Not (dsRange Is Nothing) AndAlso Not IsDBNull(dsRange.Rows(0).Item("SBP_NORM_MIN")) And Not IsDBNull(dsRange.Rows(0).Item("SBP_NORM_MAX")) Then
+                If Not (dsRange Is Nothing) AndAlso dsRange.Rows.Count > 0 AndAlso Not IsDBNull(dsRange.Rows(0).Item("SBP_NORM_MIN")) AndAlso Not IsDBNull(dsRange.Rows(0).Item("SBP_NORM_MAX")) Then
                     datasetTemp = datasetTemp & "<trendlines>"
                     datasetTemp = datasetTemp & "<line startValue='" & dsRange.Rows(0).Item("SBP_NORM_MIN") & "' endValue='" & dsRange.Rows(0).Item("SBP_NORM_MAX") & "' color='33CC99' displayValue='NormalRange'  isTrendZone='1'/>" & vbCrLf
                     datasetTemp = datasetTemp & "</trendlines>"
@@ -597,7 +597,7 @@ Public Class EMR_IPTreatmentSummary
 
             If paramData("DBP") = "True" Then
                 datasetDBP = datasetDBP & "</dataset>"
-                If Not (dsRange Is Nothing) AndAlso Not IsDBNull(dsRange.Rows(0).Item("DBP_NORM_MIN")) And Not IsDBNull(dsRange.Rows(0).Item("DBP_NORM_MAX")) Then
+                If Not (dsRange Is Nothing) AndAlso dsRange.Rows.Count > 0 AndAlso Not IsDBNull(dsRange.Rows(0).Item("DBP_NORM_MIN")) AndAlso Not IsDBNull(dsRange.Rows(0).Item("DBP_NORM_MAX")) Then
                     datasetTemp = datasetTemp & "<trendlines>"
                     datasetTemp = datasetTemp & "<line startValue='" & dsRange.Rows(0).Item("DBP_NORM_MIN") & "' endValue='" & dsRange.Rows(0).Item("DBP_NORM_MAX") & "' color='33CC99' displayValue='NormalRange'  isTrendZone='1'/>" & vbCrLf
                     datasetTemp = datasetTemp & "</trendlines>"
@@ -605,7 +605,7 @@ Public Class EMR_IPTreatmentSummary
             End If
             If paramData("Spo2") = "True" Then
                 datasetSPO2 = datasetSPO2 & "</dataset>"
-                If Not (dsRange Is Nothing) AndAlso Not IsDBNull(dsRange.Rows(0).Item("SPO2_NORM_MIN")) And Not IsDBNull(dsRange.Rows(0).Item("SPO2_NORM_MAX")) Then
+                If Not (dsRange Is Nothing) AndAlso dsRange.Rows.Count > 0 AndAlso Not IsDBNull(dsRange.Rows(0).Item("SPO2_NORM_MIN")) AndAlso Not IsDBNull(dsRange.Rows(0).Item("SPO2_NORM_MAX")) Then
                     datasetTemp = datasetTemp & "<trendlines>"
                     datasetTemp = datasetTemp & "<line startValue='" & dsRange.Rows(0).Item("SPO2_NORM_MIN") & "' endValue='" & dsRange.Rows(0).Item("SPO2_NORM_MAX") & "' color='33CC99' displayValue='NormalRange'  isTrendZone='1'/>" & vbCrLf
                     datasetTemp = datasetTemp & "</trendlines>"
@@ -721,6 +721,7 @@ Public Class EMR_IPTreatmentSummary
         i = 0
 
         Try
+            objset = New Cylaza.Mediware.CAS.Domain.SettingsBLL().GetDoctorSettings(Request("DoCode"))
             dtRoundsdata = objIpRoundsBll.GetRoundsofDoctor("", Request("pt_no"), 0, "A", Request("ipno"), "", "", "N")
             If Not (dtRoundsdata Is Nothing) Then
                 If (dtRoundsdata.Rows.Count > 0) Then
@@ -763,26 +764,26 @@ Public Class EMR_IPTreatmentSummary
                         '------------------------IRC_REMARKS------------------------
                         sb.AppendLine("<td class='TableData'  style='word-break: break-word;'>")
                         If Not IsDBNull(dr.Item("IRC_REMARKS")) Then
-                            sb.AppendLine(dr.Item("IRC_REMARKS"))
+                            sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_REMARKS")))
                         End If
                         sb.AppendLine("</td>")
                         '------------------------Others------------------------
 
                         sb.AppendLine("<td class='TableData'>")
                         If Not IsDBNull(dr.Item("IRC_PAIN")) Then
-                            sb.AppendLine(dr.Item("IRC_PAIN") & ",")
+                            sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_PAIN")) & ",")
                         End If
                         If Not IsDBNull(dr.Item("IRC_SLEEP")) Then
-                            sb.AppendLine(dr.Item("IRC_SLEEP") & ",")
+                            sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_SLEEP")) & ",")
                         End If
                         If Not IsDBNull(dr.Item("IRC_MOTION")) Then
-                            sb.AppendLine(dr.Item("IRC_MOTION") & ",")
+                            sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_MOTION")) & ",")
                         End If
                         If Not IsDBNull(dr.Item("IRC_URINE")) Then
-                            sb.AppendLine(dr.Item("IRC_URINE") & ",")
+                            sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_URINE")) & ",")
                         End If
                         If Not IsDBNull(dr.Item("IRC_DRAINAGE")) Then
-                            sb.AppendLine(dr.Item("IRC_DRAINAGE") & ",")
+                            sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DRAINAGE")) & ",")
                         End If
                         If Not IsDBNull(dr.Item("IRN_DRAINAGEVOL")) Then
                             If dr.Item("IRN_DRAINAGEVOL") > 0 Then
@@ -792,7 +793,7 @@ Public Class EMR_IPTreatmentSummary
                             sb.AppendLine(",")
                         End If
                         If Not IsDBNull(dr.Item("IRC_DRESSING")) Then
-                            sb.AppendLine(dr.Item("IRC_DRESSING") & "")
+                            sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DRESSING")) & "")
                         End If
                         sb.AppendLine("</b> ")
                         sb.AppendLine("</td>")
@@ -870,26 +871,26 @@ Public Class EMR_IPTreatmentSummary
                                 '------------------------IRC_REMARKS------------------------
                                 sb.AppendLine("<td class='TableData'  style='word-break: break-word;'>")
                                 If Not IsDBNull(dr.Item("IRC_REMARKS")) Then
-                                    sb.AppendLine(dr.Item("IRC_REMARKS"))
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_REMARKS")))
                                 End If
                                 sb.AppendLine("</td>")
                                 '------------------------Others------------------------
 
                                 sb.AppendLine("<td class='TableData'>")
                                 If Not IsDBNull(dr.Item("IRC_PAIN")) Then
-                                    sb.AppendLine(dr.Item("IRC_PAIN") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_PAIN")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_SLEEP")) Then
-                                    sb.AppendLine(dr.Item("IRC_SLEEP") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_SLEEP")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_MOTION")) Then
-                                    sb.AppendLine(dr.Item("IRC_MOTION") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_MOTION")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_URINE")) Then
-                                    sb.AppendLine(dr.Item("IRC_URINE") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_URINE")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_DRAINAGE")) Then
-                                    sb.AppendLine(dr.Item("IRC_DRAINAGE") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DRAINAGE")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRN_DRAINAGEVOL")) Then
                                     If dr.Item("IRN_DRAINAGEVOL") > 0 Then
@@ -899,7 +900,7 @@ Public Class EMR_IPTreatmentSummary
                                     sb.AppendLine(",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_DRESSING")) Then
-                                    sb.AppendLine(dr.Item("IRC_DRESSING") & "")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DRESSING")) & "")
                                 End If
                                 sb.AppendLine("</b> ")
                                 sb.AppendLine("</td>")
@@ -973,24 +974,24 @@ Public Class EMR_IPTreatmentSummary
                                 End If
                                 sb.AppendLine("</td>")
                                 '------------------------IRC_REMARKS------------------------
-                                sb.AppendLine("<td class='TableData'  style='word-break: break-word;white-space:pre-wrap;'>" & dr.Item("IRC_REMARKS").ToString & "</td>")
+                                sb.AppendLine("<td class='TableData'  style='word-break: break-word;white-space:pre-wrap;'>" & HttpUtility.HtmlEncode(dr.Item("IRC_REMARKS").ToString) & "</td>")
                                 '------------------------Others------------------------
 
                                 sb.AppendLine("<td class='TableData'>")
                                 If Not IsDBNull(dr.Item("IRC_PAIN")) Then
-                                    sb.AppendLine(dr.Item("IRC_PAIN") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_PAIN")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_SLEEP")) Then
-                                    sb.AppendLine(dr.Item("IRC_SLEEP") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_SLEEP")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_MOTION")) Then
-                                    sb.AppendLine(dr.Item("IRC_MOTION") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_MOTION")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_URINE")) Then
-                                    sb.AppendLine(dr.Item("IRC_URINE") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_URINE")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_DRAINAGE")) Then
-                                    sb.AppendLine(dr.Item("IRC_DRAINAGE") & ",")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DRAINAGE")) & ",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRN_DRAINAGEVOL")) Then
                                     If dr.Item("IRN_DRAINAGEVOL") > 0 Then
@@ -1000,7 +1001,7 @@ Public Class EMR_IPTreatmentSummary
                                     sb.AppendLine(",")
                                 End If
                                 If Not IsDBNull(dr.Item("IRC_DRESSING")) Then
-                                    sb.AppendLine(dr.Item("IRC_DRESSING") & "")
+                                    sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DRESSING")) & "")
                                 End If
                                 sb.AppendLine("</b> ")
                                 sb.AppendLine("</td>")
@@ -1077,13 +1078,13 @@ Public Class EMR_IPTreatmentSummary
                             '------------------------CarePlan------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("IRC_CAREPLAN")) Then
-                                sb.AppendLine(dr.Item("IRC_CAREPLAN"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_CAREPLAN")))
                             End If
                             sb.AppendLine("</td>")
                             '------------------------DIET------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("IRC_DIET")) Then
-                                sb.AppendLine(dr.Item("IRC_DIET"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DIET")))
                             End If
                             sb.AppendLine("</td>")
                             '------------------------PainScore------------------------
@@ -1102,19 +1103,19 @@ Public Class EMR_IPTreatmentSummary
                             '------------------------Nutrition------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("irc_nutrition")) Then
-                                sb.AppendLine(dr.Item("irc_nutrition"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("irc_nutrition")))
                             End If
                             sb.AppendLine("</td>")
                             '------------------------Posted------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("irc_posted")) Then
-                                sb.AppendLine(dr.Item("irc_posted"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("irc_posted")))
                             End If
                             sb.AppendLine("</td>")
                             '------------------------Irc_desired------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("irc_desired")) Then
-                                sb.AppendLine(dr.Item("irc_desired"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("irc_desired")))
                             End If
                             sb.AppendLine("</td>")
 
@@ -1244,26 +1245,26 @@ Public Class EMR_IPTreatmentSummary
                     '------------------------IRC_REMARKS------------------------
                     sb.AppendLine("<td class='TableData'  style='word-break: break-word;text-decoration: line-through;'>")
                     If Not IsDBNull(dr.Item("IRC_REMARKS")) Then
-                        sb.AppendLine(dr.Item("IRC_REMARKS"))
+                        sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_REMARKS")))
                     End If
                     sb.AppendLine("</td>")
                     '------------------------Others------------------------
 
                     sb.AppendLine("<td class='TableData' style='word-break: break-word;text-decoration: line-through;'>")
                     If Not IsDBNull(dr.Item("IRC_PAIN")) Then
-                        sb.AppendLine(dr.Item("IRC_PAIN") & ",")
+                        sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_PAIN")) & ",")
                     End If
                     If Not IsDBNull(dr.Item("IRC_SLEEP")) Then
-                        sb.AppendLine(dr.Item("IRC_SLEEP") & ",")
+                        sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_SLEEP")) & ",")
                     End If
                     If Not IsDBNull(dr.Item("IRC_MOTION")) Then
-                        sb.AppendLine(dr.Item("IRC_MOTION") & ",")
+                        sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_MOTION")) & ",")
                     End If
                     If Not IsDBNull(dr.Item("IRC_URINE")) Then
-                        sb.AppendLine(dr.Item("IRC_URINE") & ",")
+                        sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_URINE")) & ",")
                     End If
                     If Not IsDBNull(dr.Item("IRC_DRAINAGE")) Then
-                        sb.AppendLine(dr.Item("IRC_DRAINAGE") & ",")
+                        sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DRAINAGE")) & ",")
                     End If
                     If Not IsDBNull(dr.Item("IRN_DRAINAGEVOL")) Then
                         If dr.Item("IRN_DRAINAGEVOL") > 0 Then
@@ -1273,7 +1274,7 @@ Public Class EMR_IPTreatmentSummary
                         sb.AppendLine(",")
                     End If
                     If Not IsDBNull(dr.Item("IRC_DRESSING")) Then
-                        sb.AppendLine(dr.Item("IRC_DRESSING") & "")
+                        sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DRESSING")) & "")
                     End If
                     sb.AppendLine("</b> ")
                     sb.AppendLine("</td>")
@@ -1357,13 +1358,13 @@ Public Class EMR_IPTreatmentSummary
                             '------------------------CarePlan------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("IRC_CAREPLAN")) Then
-                                sb.AppendLine(dr.Item("IRC_CAREPLAN"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_CAREPLAN")))
                             End If
                             sb.AppendLine("</td>")
                             '------------------------DIET------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("IRC_DIET")) Then
-                                sb.AppendLine(dr.Item("IRC_DIET"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("IRC_DIET")))
                             End If
                             sb.AppendLine("</td>")
                             '------------------------PainScore------------------------
@@ -1382,19 +1383,19 @@ Public Class EMR_IPTreatmentSummary
                             '------------------------Nutrition------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("irc_nutrition")) Then
-                                sb.AppendLine(dr.Item("irc_nutrition"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("irc_nutrition")))
                             End If
                             sb.AppendLine("</td>")
                             '------------------------Posted------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("irc_posted")) Then
-                                sb.AppendLine(dr.Item("irc_posted"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("irc_posted")))
                             End If
                             sb.AppendLine("</td>")
                             '------------------------Irc_desired------------------------
                             sb.AppendLine("<td class='TableData'>")
                             If Not IsDBNull(dr.Item("irc_desired")) Then
-                                sb.AppendLine(dr.Item("irc_desired"))
+                                sb.AppendLine(HttpUtility.HtmlEncode(dr.Item("irc_desired")))
                             End If
                             sb.AppendLine("</td>")
 

@@ -6,10 +6,10 @@ Public Class NotesTests
         " insert into rounds_notes (opn_key, ip_no, pt_no, do_code, irc_notetype, ird_roundsdate, irc_remarks, irn_painscore, irc_careplan) values" &
         " (1, 'IP1', 'P1', 'D1', 'A', '2026-12-02 10:00', 'Admitted with fever', 11, 'Antibiotics')," &
         " (2, 'IP1', 'P1', 'D2', 'C', '2026-12-05 11:30', 'Cardiology review', 0, null)," &
-        " (3, 'IP1', 'P1', 'D1', 'P', '2026-12-10 08:30', 'Improving', 0, null);" &
+        " (3, 'IP1', 'P1', 'D1', 'P', '2026-12-10 08:30', 'Improving, urine <500 ml', 0, null);" &
         " insert into rounds_notes_log (ird_id, opn_key, ip_no, pt_no, do_code, irc_notetype, ird_roundsdate, irc_remarks, irn_painscore, ird_logdate, username) values" &
         " (2, 2, 'IP1', 'P1', 'D2', 'C', '2026-12-05 11:30', 'Cardiology first review', 0, '2026-12-05 12:00', 'Bob')," &
-        " (3, 3, 'IP1', 'P1', 'D1', 'P', '2026-12-10 08:30', 'Improving slowly', 0, '2026-12-10 09:00', 'Ann')"
+        " (3, 3, 'IP1', 'P1', 'D1', 'P', '2026-12-10 08:30', 'Improving slowly, urine <400 ml', 0, '2026-12-10 09:00', 'Ann')"
 
     <Fact>
     Public Sub ThePageShowsTheNotesOfEachType()
@@ -20,6 +20,7 @@ Public Class NotesTests
             Assert.Contains(heading, html)
         Next
         Assert.Contains("<td class='TableData'>" & vbLf & "NA" & vbLf & "</td>", html)
+        Assert.Contains("Improving, urine &lt;500 ml", html)
     End Sub
 
     <Fact>
@@ -39,7 +40,7 @@ Public Class NotesTests
         Sql(Notes)
         Dim html = PageMethod("LoadProgressNotesHistory", "{""ptno"": ""P1"", ""ipno"": ""IP1"", ""type"": ""P"", ""opnkey"": ""0""}")
         Assert.Contains("<h4>Progress Notes : Doctor</h4>", html)
-        Assert.Contains("Improving slowly", html)
+        Assert.Contains("Improving slowly, urine &lt;400 ml", html)
         Assert.Contains("<td>10/12/2026 09:00:00 AM</td>" & vbLf & "<td>Ann</td>", html)
         Assert.DoesNotContain("Cardiology first review", html)
         html = PageMethod("LoadProgressNotesHistory", "{""ptno"": ""P1"", ""ipno"": ""IP1"", ""type"": ""C"", ""opnkey"": ""2""}")

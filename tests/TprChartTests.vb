@@ -22,6 +22,10 @@ Public Class TprChartTests
         Assert.Equal(5, Count(Chart("IP1", "min"), "<category "))
         Sql("update hospital_settings set default_unit_of_temp = 'F'")
         Assert.Contains("<dataset seriesName='Temperature(F)' color='66FF33'><set value='98.8' />", Chart("IP1", "all"))
+        Sql("delete from vitals_range")
+        xml = Chart("IP1", "all")
+        Assert.Contains("<dataset seriesName='Pulse(/min)' color='CC0000'><set value='76' />", xml)
+        Assert.DoesNotContain("<trendlines>", xml)
         Assert.Equal("", Chart("IP2", "all"))
     End Sub
 End Class

@@ -10,9 +10,9 @@ Namespace Cylaza.Mediware.CAS.Domain
     End Class
 
     Public Class VitalsBLL
-        ' The normal ranges: always one row, NULL where no range is set.
+        ' The normal ranges: one row, or none where no range is set.
         Public Function GetVitalsRange(ByVal ipNo As String, ByVal ParamArray others() As Object) As DataTable
-            Return New ClassDbFunctions().GetDataTable("select r.* from (select 1) one left join vitals_range r on true limit 1")
+            Return New ClassDbFunctions().GetDataTable("select * from vitals_range limit 1")
         End Function
     End Class
 End Namespace
