@@ -63,7 +63,7 @@ Public Class AdmissionTests
         Assert.Contains("Reference On : 03/12/2026", html)
         html = GetPage("Pt_No=P1&IpNo=IP1&DoCode=D2&TrSlno=2")
         Assert.Contains("Transferred To Dr.  John Smith   [General Medicine]", html)
-        Assert.Equal(4, Count(html, """&TrSlno="" + '2'"))
+        Assert.Equal(5, Count(html, """&TrSlno="" + '2'"))
         Assert.Equal(3, Count(html, "data-visitdate="))
         Assert.DoesNotContain("id=""DivReferrence""", GetPage("Pt_No=P1&IpNo=IP1&DoCode=D1&CvSlno=2"))
     End Sub
