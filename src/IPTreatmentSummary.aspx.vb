@@ -263,7 +263,6 @@ Public Class EMR_IPTreatmentSummary
 
         Dim ObjIpBll As New IPConsultBLL
         Dim dtDetails As New DataTable
-        Dim strHTML As String = ""
         Dim sb As New System.Text.StringBuilder()
 
         Try
@@ -330,7 +329,6 @@ Public Class EMR_IPTreatmentSummary
 
     Private Function CallPacsLink() As Boolean
         Dim objSett As New SettingsBLL
-        Dim oClassDb As New ClassDbFunctions
         Dim objHosp As New HospitalSettingsDto
         Dim pacslink As String = ""
         Dim dtparam As New DataTable
@@ -411,8 +409,6 @@ Public Class EMR_IPTreatmentSummary
     Public Shared Function TprChart(ByVal paramData As Dictionary(Of String, String)) As String
         Dim ObjIpBll As New IPVitalSignsBLL
         Dim dv As New DataTable
-        Dim objConsult As New IPConsultDto
-        Dim strHTML As String = ""
         Dim sb As New System.Text.StringBuilder()
 
         Dim objgen As New GenFunction
@@ -716,9 +712,7 @@ Public Class EMR_IPTreatmentSummary
         Dim dtRoundsdata As New DataTable
         Dim sb As New System.Text.StringBuilder()
         Dim objset As DoctorSettingsDto = New DoctorSettingsDto
-        Dim i As Integer
         Dim objGen As New GenFunction
-        i = 0
 
         Try
             objset = New Cylaza.Mediware.CAS.Domain.SettingsBLL().GetDoctorSettings(Request("DoCode"))
@@ -741,7 +735,6 @@ Public Class EMR_IPTreatmentSummary
                     sb.AppendLine("<td class='TableHead' style='width:25%;'>Remarks</td>")
                     sb.AppendLine("<td class='TableHead' style='width:20%;'>Prepared By</td>")
                     sb.AppendLine("</tr>")
-                    i = 0
                     For Each dr As DataRow In dtRoundsdata.Rows()
 
                         sb.AppendLine("<tr>")
@@ -848,7 +841,6 @@ Public Class EMR_IPTreatmentSummary
                             sb.AppendLine("<td class='TableHead' style='width:25%;'>Remarks</td>")
                             sb.AppendLine("<td class='TableHead' style='width:20%;'>Prepared By</td>")
                             sb.AppendLine("</tr>")
-                            i = 0
                             For Each dr As DataRow In dtConsult.Rows()
 
                                 sb.AppendLine("<tr>")
@@ -953,7 +945,6 @@ Public Class EMR_IPTreatmentSummary
                             sb.AppendLine("<td class='TableHead' style='width:25%;'>Remarks</td>")
                             sb.AppendLine("<td class='TableHead' style='width:20%;'>Prepared By</td>")
                             sb.AppendLine("</tr>")
-                            i = 0
                             For Each dr As DataRow In dtProgressNotes.Rows()
 
                                 sb.AppendLine("<tr>")
@@ -1028,7 +1019,6 @@ Public Class EMR_IPTreatmentSummary
                 sb.AppendLine("</div>")
             End If
 
-            Dim objRounds As New Cylaza.Mediware.CAS.Domain.IpPatientRoundsBLL
             dtRoundsdata = objIpRoundsBll.GetRoundsofDoctor("", Request("pt_no"), 0, "S", "", "", "", "N")
             If Not (dtRoundsdata Is Nothing) Then
                 If (dtRoundsdata.Rows.Count > 0) Then
@@ -1054,10 +1044,8 @@ Public Class EMR_IPTreatmentSummary
                         sb.AppendLine("</tr>")
                     End If
 
-                    i = 0
                     For Each dr As DataRow In dtRoundsdata.Rows()
                         If (Not IsDBNull(dr.Item("IRC_DIET")) Or Val(dr.Item("irn_painscore")) <> 0 Or Not IsDBNull(dr.Item("irc_nutrition")) Or Not IsDBNull(dr.Item("irc_posted")) Or Not IsDBNull(dr.Item("irc_desired")) Or Not IsDBNull(dr.Item("IRC_CAREPLAN"))) Then
-                            i = i + 1
                             sb.AppendLine("<tr>")
                             '------------------------ Date---------------------------
                             sb.AppendLine("<td class='TableData' >")
@@ -1155,9 +1143,7 @@ Public Class EMR_IPTreatmentSummary
         Dim sb As New System.Text.StringBuilder()
         Dim objset As DoctorSettingsDto = New DoctorSettingsDto
         Dim strHTML As String = ""
-        Dim i As Integer
         Dim objGen As New GenFunction
-        i = 0
         Dim heading As String = ""
         Dim objIpPatientRounds As New Cylaza.Mediware.CAS.Core.IPConsultDto()
         Dim objIpbll As New Cylaza.Mediware.CAS.Domain.IPConsultBLL()
@@ -1207,7 +1193,6 @@ Public Class EMR_IPTreatmentSummary
                 sb.AppendLine("<td class='TableHead' style='width:8%;'>Edited Date</td>")
                 sb.AppendLine("<td class='TableHead' style='width:10%;'>Edited By</td>")
                 sb.AppendLine("</tr>")
-                i = 0
                 For Each dr As DataRow In dtRoundsdata.Rows()
 
                     sb.AppendLine("<tr >")
@@ -1308,7 +1293,6 @@ Public Class EMR_IPTreatmentSummary
                 sb.AppendLine("</div>")
             End If
 
-            Dim objRounds As New Cylaza.Mediware.CAS.Domain.IpPatientRoundsBLL
             dtRoundsdata = objIpRoundsBll.GetRoundsNotesHistory(objIpPatientRounds.OpnKey, objIpPatientRounds.PatientNo, 0, "", "", "", "", "N")
             If Not (dtRoundsdata Is Nothing) Then
                 If (dtRoundsdata.Rows.Count > 0) Then
@@ -1334,10 +1318,8 @@ Public Class EMR_IPTreatmentSummary
                         sb.AppendLine("</tr>")
                     End If
 
-                    i = 0
                     For Each dr As DataRow In dtRoundsdata.Rows()
                         If (Not IsDBNull(dr.Item("IRC_DIET")) Or Val(dr.Item("irn_painscore")) <> 0 Or Not IsDBNull(dr.Item("irc_nutrition")) Or Not IsDBNull(dr.Item("irc_posted")) Or Not IsDBNull(dr.Item("irc_desired")) Or Not IsDBNull(dr.Item("IRC_CAREPLAN"))) Then
-                            i = i + 1
                             sb.AppendLine("<tr class='ClsItemStrike'>")
                             '------------------------ Date---------------------------
                             sb.AppendLine("<td class='TableData' >")
