@@ -51,7 +51,7 @@ Public Class EMR_IPTreatmentSummary
             End If
             objGen.RunScript(Me, "$('.tprchk').removeAttr('disabled');", True)
             Dim objset As Cylaza.Mediware.CAS.Domain.SettingsBLL = New Cylaza.Mediware.CAS.Domain.SettingsBLL
-            Dim objDoctorsetting As DoctorSettingsDto = New DoctorSettingsDto
+            Dim objDoctorsetting As DoctorSettingsDto
             objDoctorsetting = objset.GetDoctorSettings(Request("DoCode"))
             If objDoctorsetting.EnableTextSelection = True Then
                 objGen.RunScript(Me, "AddSelectClass();", True)
@@ -100,8 +100,7 @@ Public Class EMR_IPTreatmentSummary
 
             If dtadmissions.Rows.Count = 0 Then
                 RunScript("$('#topbar,#divTools1').hide();", True)
-                If objGeneralFunctions.ConvertToDate(Date.Today.ToString("dd/MM/yyyy"), TempAdmDate, "dd/MM/yyyy") Then
-                End If
+                objGeneralFunctions.ConvertToDate(Date.Today.ToString("dd/MM/yyyy"), TempAdmDate, "dd/MM/yyyy")
                 dtVisits = objInvestigation.GetResults(Request("Docode"), Request("Pt_No"), "", "Billed", TempAdmDate, TempAdmDate, 5, "", "", Nothing, "", Nothing, "ALL", "")
                 If dtVisits.Rows.Count > 0 Then
                     If Request("CModule") <> "LR" Then
@@ -430,10 +429,8 @@ Public Class EMR_IPTreatmentSummary
 
         Dim count As Integer
         Dim objSettings As New Cylaza.Mediware.CAS.Domain.SettingsBLL
-        Dim objHospitalsettings As New HospitalSettingsDto
+        Dim objHospitalsettings As HospitalSettingsDto
         count = 1
-        objHospitalsettings = New HospitalSettingsDto
-        objSettings = New Cylaza.Mediware.CAS.Domain.SettingsBLL
         objHospitalsettings = objSettings.GetHospitalSettings
 
         dsRange = objNurse.GetVitalsRange(paramData("IpNO"), "", "", "", "IP")
@@ -647,7 +644,7 @@ Public Class EMR_IPTreatmentSummary
         Try
             If Not IsNothing(Request("cModule")) Then
                 If Request("cModule") = "NS" Then
-                    Dim objNurse As New Cylaza.Mediware.CAS.Core.NurseStationDto
+                    Dim objNurse As Cylaza.Mediware.CAS.Core.NurseStationDto
                     Dim objNSBll As New Cylaza.Mediware.CAS.Domain.NurseStationBLL
                     objNurse = objNSBll.GetNurseParam(Session("OutletCode"))
                     If objNurse.SHOWSIGNIFICANTDATA = True Then
@@ -655,7 +652,6 @@ Public Class EMR_IPTreatmentSummary
                         hdnSignificantDataTitle.Value = "Significant Data"
                     End If
                 Else
-                    objDoctorsetting = New DoctorSettingsDto
                     objsetBLL = New Cylaza.Mediware.CAS.Domain.SettingsBLL
 
                     objDoctorsetting = objsetBLL.GetDoctorSettings(Session("DoCode"))
@@ -666,7 +662,6 @@ Public Class EMR_IPTreatmentSummary
                 End If
 
             Else
-                objDoctorsetting = New DoctorSettingsDto
                 objsetBLL = New Cylaza.Mediware.CAS.Domain.SettingsBLL
 
                 objDoctorsetting = objsetBLL.GetDoctorSettings(Session("DoCode"))
@@ -711,7 +706,7 @@ Public Class EMR_IPTreatmentSummary
         Dim objIpRoundsBll As New Cylaza.Mediware.CAS.Domain.IpPatientRoundsBLL
         Dim dtRoundsdata As New DataTable
         Dim sb As New System.Text.StringBuilder()
-        Dim objset As DoctorSettingsDto = New DoctorSettingsDto
+        Dim objset As DoctorSettingsDto
         Dim objGen As New GenFunction
 
         Try
