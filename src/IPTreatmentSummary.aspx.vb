@@ -85,7 +85,7 @@ Public Class EMR_IPTreatmentSummary
         Dim tblData As String = ""
         Dim lidata As String = ""
         Dim CurIPNo As String = ""
-        Dim dtVisits As New DataTable
+        Dim dtResults As New DataTable
         Dim objInvestigation As New InvestigationBLL
 
         Dim objhospbll As New HospitalBLL
@@ -101,12 +101,12 @@ Public Class EMR_IPTreatmentSummary
             If dtadmissions.Rows.Count = 0 Then
                 RunScript("$('#topbar,#divTools1').hide();", True)
                 objGeneralFunctions.ConvertToDate(Date.Today.ToString("dd/MM/yyyy"), TempAdmDate, "dd/MM/yyyy")
-                dtVisits = objInvestigation.GetResults(Request("Docode"), Request("Pt_No"), "", "Billed", TempAdmDate, TempAdmDate, 5, "", "", Nothing, "", Nothing, "ALL", "")
-                If dtVisits.Rows.Count > 0 Then
+                dtResults = objInvestigation.GetResults(Request("Docode"), Request("Pt_No"), "", "Billed", TempAdmDate, TempAdmDate, 5, "", "", Nothing, "", Nothing, "ALL", "")
+                If dtResults.Rows.Count > 0 Then
                     If Request("CModule") <> "LR" Then
                         Dim abnormalUrl As String = "InvestigationStatusView.aspx?From=NS&Pt_No=" & HttpUtility.UrlEncode(Request("Pt_no")) & "&IpNo=" & HttpUtility.UrlEncode(Request("Ipno")) & "&DoCode=" & HttpUtility.UrlEncode(Request("Docode")) & "&AdmitDate=" & HttpUtility.UrlEncode(Request("AdmitDate")) & "&CvSlno=" & HttpUtility.UrlEncode(Request("CvSlno")) & "&TrSlno=" & HttpUtility.UrlEncode(Request("TrSlno")) & "&OPIP=IP&Type=ABNORMAL"
                         htmlData &= "<div id='ClsAbnormal' data-url='" & HttpUtility.HtmlAttributeEncode(abnormalUrl) & "' title='Abnormal Result' style='float: left;padding-right: 10px;cursor:pointer;padding-left: 10px;margin-top:-16px;'>"
-                        htmlData &= "<div class='NotifyBubble pulse'>" & dtVisits.Rows.Count & "</div></div>"
+                        htmlData &= "<div class='NotifyBubble pulse'>" & dtResults.Rows.Count & "</div></div>"
                     End If
                     Response.Write(htmlData)
                 End If
@@ -411,7 +411,7 @@ Public Class EMR_IPTreatmentSummary
         Dim sb As New System.Text.StringBuilder()
 
         Dim objgen As New GenFunction
-        Dim objNurse As New Cylaza.Mediware.CAS.Domain.VitalsBLL
+        Dim objVitals As New Cylaza.Mediware.CAS.Domain.VitalsBLL
         Dim dsRange As New DataTable
         Dim datasetTemp As String = ""
         Dim datasetPulse As String = ""
@@ -433,7 +433,7 @@ Public Class EMR_IPTreatmentSummary
         count = 1
         objHospitalsettings = objSettings.GetHospitalSettings
 
-        dsRange = objNurse.GetVitalsRange(paramData("IpNO"), "", "", "", "IP")
+        dsRange = objVitals.GetVitalsRange(paramData("IpNO"), "", "", "", "IP")
         dv = ObjIpBll.GetIPPatientVitals(paramData("IpNO"), Date.MinValue, "", "")
 
         If dv.Select("Temperature<>0 or Pulse<>0 or Respiration<>0 or SBP<>0  or DBP<>0 or SPO2<>0 or PCO2<>0 or ETCO2<>0 or HCO3<>0 or CVP<>0 or Ph<>0 or FHS<>0 or RBS<>0 ").Length > 0 Then
@@ -1140,13 +1140,13 @@ Public Class EMR_IPTreatmentSummary
         Dim strHTML As String = ""
         Dim objGen As New GenFunction
         Dim heading As String = ""
-        Dim objIpPatientRounds As New Cylaza.Mediware.CAS.Core.IPConsultDto()
+        Dim objIpConsult As New Cylaza.Mediware.CAS.Core.IPConsultDto()
         Dim objIpbll As New Cylaza.Mediware.CAS.Domain.IPConsultBLL()
         Try
             If Val(opnkey) > 0 Then
 
-                objIpPatientRounds = objIpbll.GetIPConsultation(Val(opnkey))
-                dtRoundsdata = objIpRoundsBll.GetRoundsNotesHistory(objIpPatientRounds.OpnKey, objIpPatientRounds.PatientNo, 0, "", "", "", "", "N")
+                objIpConsult = objIpbll.GetIPConsultation(Val(opnkey))
+                dtRoundsdata = objIpRoundsBll.GetRoundsNotesHistory(objIpConsult.OpnKey, objIpConsult.PatientNo, 0, "", "", "", "", "N")
             Else
                 dtRoundsdata = objIpRoundsBll.GetRoundsNotesHistory("", ptno, 0, type, ipno, "", "", "N")
             End If
@@ -1288,7 +1288,7 @@ Public Class EMR_IPTreatmentSummary
                 sb.AppendLine("</div>")
             End If
 
-            dtRoundsdata = objIpRoundsBll.GetRoundsNotesHistory(objIpPatientRounds.OpnKey, objIpPatientRounds.PatientNo, 0, "", "", "", "", "N")
+            dtRoundsdata = objIpRoundsBll.GetRoundsNotesHistory(objIpConsult.OpnKey, objIpConsult.PatientNo, 0, "", "", "", "", "N")
             If Not (dtRoundsdata Is Nothing) Then
                 If (dtRoundsdata.Rows.Count > 0) Then
                     If dtRoundsdata.Select("IRC_DIET is not null or irn_painscore<>0 or irc_nutrition  is not null or irc_posted  is not null or irc_desired  is not null or IRC_CAREPLAN  is not null", "").Length > 0 Then
